@@ -58,8 +58,8 @@ Public Class ClientTests
 
     <Fact>
     Public Sub Start_OpensTheClientWindowAndKeepsRunning()
-        Dim start As New ProcessStartInfo("mono", """" & AppDomain.CurrentDomain.BaseDirectory & "TCPClient2.exe""")
-        start.UseShellExecute = False
+        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TCPClient2.exe") & """")
+        start.UseShellExecute = False : start.RedirectStandardError = True
         Using program As Process = Process.Start(start)
             Dim shown As Boolean = False
             Dim deadline As Date = Now.AddSeconds(30)
@@ -72,7 +72,7 @@ Public Class ClientTests
             System.Threading.Thread.Sleep(1000)
             Dim running As Boolean = Not program.HasExited
             If running Then program.Kill()
-            Assert.True(shown AndAlso running)
+            Assert.True(shown AndAlso running, program.StandardError.ReadToEnd())
         End Using
     End Sub
 
