@@ -149,6 +149,8 @@ Public Class Form1
                 MyDataStream.Close()
                 ' From here on, reads in CheckForData throw and are swallowed.
                 Client.Close()
+                ' The connection is gone, so FormClosing must not send Disconnect on it.
+                ClientStatus = 0
             Case "Connect:"
                 'connect
                 MsgBox("Connected")
