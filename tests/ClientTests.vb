@@ -58,6 +58,8 @@ Public Class ClientTests
 
     <Fact>
     Public Sub Start_OpensTheClientWindowAndKeepsRunning()
+        Window.Close()
+        Application.DoEvents()
         Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TCPClient2.exe") & """")
         start.UseShellExecute = False : start.RedirectStandardError = True
         Using program As Process = Process.Start(start)
