@@ -60,8 +60,7 @@ Public Class ClientTests
     Public Sub Start_OpensTheClientWindowAndKeepsRunning()
         Window.Close()
         Application.DoEvents()
-        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TCPClient2.exe") & """")
-        start.UseShellExecute = False : start.RedirectStandardError = True
+        Dim start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TCPClient2.exe") & """") With {.UseShellExecute = False, .RedirectStandardError = True}
         Using program As Process = Process.Start(start)
             Dim shown As Boolean = False
             Dim deadline As Date = Now.AddSeconds(30)
