@@ -78,14 +78,12 @@ Module ChatServer
                 End If
             Else
                 Dim command As String = Split(piece, "|-|")(0)
-                If command = "NewUser:" Then
-                    'The newcomer is told of each user already there, with the frame that user joined with.
-                    For Each other As Member In Members
-                        If other.Joined IsNot Nothing Then Queue(member, other.Joined)
-                    Next
-                End If
                 For Each other As Member In Members
-                    If other IsNot member AndAlso other.Joined IsNot Nothing Then Queue(other, piece)
+                    If other IsNot member AndAlso other.Joined IsNot Nothing Then
+                        'A newcomer is told of each user already there, with the frame that user joined with.
+                        If command = "NewUser:" Then Queue(member, other.Joined)
+                        Queue(other, piece)
+                    End If
                 Next
                 If command = "NewUser:" Then member.Joined = piece
                 If command = "Disconnect:" Then Return False
