@@ -113,8 +113,8 @@ Public Class Form1
         Dim CommandString() As String
         Dim text1 As String = text
         If InStr(text1, "|=|") Then
-            ' Only the first frame in one read is handled. Anything after the first "|=|" is
-            ' dropped, and so is the zero padding left over in the receive buffer.
+            ' Only the first frame is handled here. What follows the first "|=|" in the same read
+            ' is handled at the end of this sub, and the zero padding of the receive buffer is dropped.
             text1 = Mid(text1, 1, InStr(text1, "|=|") - 1)
             'Split it apart based upon the Seperators
             CommandString = Split(text1, "|-|")
@@ -143,14 +143,17 @@ Public Class Form1
                 SendNotice("<-RCVD->")
             Case "Disconnect:"
                 'user disconnect 
-                TxtUserList.Text = Replace(TxtUserList.Text, CommandString(2) & vbCrLf, "")
+                TxtUserList.Text = Mid(Replace(vbCrLf & TxtUserList.Text, vbCrLf & CommandString(2) & vbCrLf, vbCrLf), 3)
                 TxtChat.Text = TxtChat.Text & "User: " & CommandString(2) & " -Disconnected-" & vbCrLf
                 SendNotice("<-RCVD->")
-                MyDataStream.Close()
-                ' From here on, reads in CheckForData throw and are swallowed.
-                Client.Close()
-                ' The connection is gone, so FormClosing must not send Disconnect on it.
-                ClientStatus = 0
+                ' Only a Disconnect for this user ends this client's own connection.
+                If CommandString(2) = TxtUserName.Text Then
+                    MyDataStream.Close()
+                    ' From here on, reads in CheckForData throw and are swallowed.
+                    Client.Close()
+                    ' The connection is gone, so FormClosing must not send Disconnect on it.
+                    ClientStatus = 0
+                End If
             Case "Connect:"
                 'connect
                 MsgBox("Connected")
@@ -179,7 +182,9 @@ Public Class Form1
                 ' Unknown text is answered with "<-ERR->" so the server can send it again.
                 SendNotice("<-ERR->")
         End Select
-
+        ' A read can hold more than one frame: what follows the first "|=|" is handled the same way.
+        Dim rest As String = Mid(text, InStr(text, "|=|") + 3)
+        If InStr(text, "|=|") AndAlso rest.TrimEnd(vbNullChar) <> "" Then CheckMessege(rest)
 
     End Sub
     Private Sub SendNotice(ByVal MyNotice As String)

@@ -103,14 +103,19 @@ Public Class ClientTests
         Assert.Equal("Bob" & vbCrLf, Text("TxtUserList"))
         Assert.Equal("User: Bob -Connected-" & vbCrLf, Text("TxtChat"))
 
-        Send("Message:|-|hello|-|Bob|=|")
-        Expect("<-RCVD->")
-        Assert.EndsWith(vbCrLf & "Bob: hello" & vbCrLf, Text("TxtChat"))
+        'Two frames that arrive in one read.
+        Send("Message:|-|hello|-|Bob|=|Message:|-|again|-|Bob|=|")
+        Expect("<-RCVD-><-RCVD->")
+        Assert.EndsWith(vbCrLf & "Bob: hello" & vbCrLf & "Bob: again" & vbCrLf, Text("TxtChat"))
 
         Send("Disconnect:|-||-|Bob|=|")
         Expect("<-RCVD->")
         Assert.Equal("", Text("TxtUserList"))
         Assert.EndsWith(vbCrLf & "User: Bob -Disconnected-" & vbCrLf, Text("TxtChat"))
+
+        'Another user's leaving keeps this client connected.
+        Send("Message:|-|bye|-|Cy|=|")
+        Expect("<-RCVD->")
     End Sub
 
     <Fact>
@@ -123,7 +128,7 @@ Public Class ClientTests
     <Fact>
     Public Sub Leave_AfterTheServersDisconnect_ClosesWithoutWriting()
         Connect()
-        Send("Disconnect:|-||-|Bob|=|")
+        Send("Disconnect:|-||-|Ann|=|")
         Expect("<-RCVD->")
         Window.Close()
         Assert.Equal(0, Server.Read(New Byte(0) {}, 0, 1))
