@@ -112,9 +112,11 @@ Public Class Form1
     Private Sub CheckMessege(ByVal text As String)
         Dim CommandString() As String
         Dim text1 As String = text
+        'What follows the first frame in the same read, handled at the end of this sub.
+        Dim rest As String = ""
         If InStr(text1, "|=|") Then
-            ' Only the first frame is handled here. What follows the first "|=|" in the same read
-            ' is handled at the end of this sub, and the zero padding of the receive buffer is dropped.
+            ' Only the first frame is handled here, and the zero padding of the receive buffer is dropped.
+            rest = Mid(text1, InStr(text1, "|=|") + 3)
             text1 = Mid(text1, 1, InStr(text1, "|=|") - 1)
             'Split it apart based upon the Seperators
             CommandString = Split(text1, "|-|")
@@ -182,9 +184,8 @@ Public Class Form1
                 ' Unknown text is answered with "<-ERR->" so the server can send it again.
                 SendNotice("<-ERR->")
         End Select
-        ' A read can hold more than one frame: what follows the first "|=|" is handled the same way.
-        Dim rest As String = Mid(text, InStr(text, "|=|") + 3)
-        If InStr(text, "|=|") AndAlso rest.TrimEnd(vbNullChar) <> "" Then CheckMessege(rest)
+        ' A read can hold more than one frame: what follows the first one, less the padding, is handled the same way.
+        If rest.TrimEnd(vbNullChar) <> "" Then CheckMessege(rest)
 
     End Sub
     Private Sub SendNotice(ByVal MyNotice As String)
