@@ -194,7 +194,6 @@ Public Class Form1
         'we interpreted the last command sent.
 
 
-        MyNotice = MyNotice
         'turn the string into bytes
         Dim myByte() As Byte = System.Text.Encoding.ASCII.GetBytes(MyNotice)
         'send the data to the server
